@@ -34,7 +34,7 @@ Partial Public Class MainWindow
         ' server accepts a TCP connection. InitializeComponent and everything below wait on
         ' it, so no window or tray icon exists while the server is unreachable.
         While (MainWindow.ServerIsAvailble() = False)
-            Threading.Thread.Sleep(30000)
+            System.Threading.Thread.Sleep(30000)
         End While
 
         ' This call is required by the designer.
@@ -210,6 +210,28 @@ Partial Public Class MainWindow
         End If
     End Sub
 
+    ''' <summary>
+    ''' Starts GetAlert on a pool thread. LoadAlertCompleted ends it through the delegate passed
+    ''' as AsyncState.
+    ''' </summary>
+    Private Sub LoadLatestAlert()
+        Dim getAlert As New IAlertCrudServices_GetAlert_AsyncHandler(AddressOf Network.RemoteServices.Instance.IAlertCrudServices.GetAlert)
+        getAlert.BeginInvoke(AddressOf LoadAlertCompleted, getAlert)
+    End Sub
+
+    ''' <summary>
+    ''' Shown once, as a new alert is. Clearing FirstRun makes later loads show the latest alert.
+    ''' </summary>
+    Private Sub LoadWelcomeMessage()
+        m_AlertWebBrowser.DocumentText = "<html><body><h2>Welcome to MinoLia</h2><p>New alerts from Ixretix Online Services will appear here.</p></body></html>"
+        Me.ExtendedNotifyIcon_OnShowWindow()
+        Dim fauxClick As New RoutedEventArgs(ButtonBase.ClickEvent)
+        Me.PinButton.IsChecked = True
+        PinButton.RaiseEvent(fauxClick)
+        My.Settings.FirstRun = False
+        My.Settings.Save()
+    End Sub
+
     Public Sub SetupSecurity(ByVal p_Member As OSCommon.DataTransferObjects.Member)
     End Sub
 
@@ -341,9 +363,9 @@ Partial Public Class MainWindow
 
     Private Sub PinButton_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles PinButton.Click
         If PinButton.IsChecked.GetValueOrDefault() Then
-            PinImage.Source = New Imaging.BitmapImage(New Uri("pack://application:,,/Images/Pinned.png"))
+            PinImage.Source = New Media.Imaging.BitmapImage(New Uri("pack://application:,,/Images/Pinned.png"))
         Else
-            PinImage.Source = New Imaging.BitmapImage(New Uri("pack://application:,,/Images/Un-Pinned.png"))
+            PinImage.Source = New Media.Imaging.BitmapImage(New Uri("pack://application:,,/Images/Un-Pinned.png"))
             ' Unpinning counts as a close request, so the window hides at once instead of
             ' waiting for the mouse to leave the tray icon.
             m_CloseButtonClicked = True
@@ -369,7 +391,7 @@ Partial Public Class MainWindow
         If Network.RemoteServices.Instance.ConnectionEstablished Then Return
 
         Do Until MainWindow.ServerIsAvailble()
-            Threading.Thread.Sleep(10000)
+            System.Threading.Thread.Sleep(10000)
         Loop
 
         EstablishConnection()

@@ -12,6 +12,7 @@ Namespace Network
         Public Sub New(ByVal p_DebugName As String, ByVal p_Tag As Object)
             TimerProvider.Attach(Me)
             m_DebugName = p_DebugName
+            Tag = p_Tag
         End Sub
 
 
@@ -175,6 +176,7 @@ Namespace Network
 
                     Dim mi As New MethodInvocation(New EventWasNotReceivedEventHandler(AddressOf OnEventWasNotReceived), _
                         New Object() {m_RequestedItem, Tag})
+                    NetworkEvents.ProcessInvocationAsynchronously(mi)
                 End If
             End SyncLock
         End Sub
@@ -203,7 +205,7 @@ Namespace Network
         Public MethodArgs() As Object
 
 
-        Public Sub New(ByVal p_Delegate As [Delegate], ByVal p_Args() As Object)
+        Public Sub New(ByVal p_Delegate As [Delegate], ByVal ParamArray p_Args() As Object)
             MethodDelegate = p_Delegate
             MethodArgs = p_Args
         End Sub

@@ -1,0 +1,4 @@
+Namespace Services
+    Public Interface IMemberCRUDServices
+    End Interface
+End Namespace

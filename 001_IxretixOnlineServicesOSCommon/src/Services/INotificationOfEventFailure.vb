@@ -1,0 +1,5 @@
+Namespace Services
+    Public Interface INotificationOfEventFailure
+        Sub EventFailed()
+    End Interface
+End Namespace

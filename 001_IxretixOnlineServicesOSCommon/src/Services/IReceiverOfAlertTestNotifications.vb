@@ -1,0 +1,8 @@
+Imports Ixretix.OnlineServices.OSCommon.DataTransferObjects
+Imports Ixretix.OnlineServices.OSCommon.Entities
+
+Namespace Services
+    Public Interface IReceiverOfAlertTestNotifications
+        Sub AlertTestFired(ByVal p_TypeOfChange As TypeOfChange, ByVal p_Alert As Alert)
+    End Interface
+End Namespace
