@@ -104,42 +104,44 @@ Module AlertServer
     End Function
 End Module
 
-Public Class SecurityServices
+''' <summary>
+''' An infinite lease keeps the published services alive for the life of the server.
+''' </summary>
+Public MustInherit Class PublishedService
     Inherits MarshalByRefObject
-    Implements ISecurityServices
 
     Public Overrides Function InitializeLifetimeService() As Object
         Return Nothing
     End Function
+End Class
+
+Public Class SecurityServices
+    Inherits PublishedService
+    Implements ISecurityServices
 
     Public Sub CheckVersion(ByVal p_Major As Integer, ByVal p_Minor As Integer) Implements ISecurityServices.CheckVersion
         If p_Major <> 1 OrElse p_Minor <> 0 Then Throw New NotSupportedException(String.Format("Version {0}.{1} is not served; this server serves 1.0.", p_Major, p_Minor))
     End Sub
 
     Public Function Login() As Member Implements ISecurityServices.Login
-        Dim userName As String
+        Dim member As OnlineServicesDS.MemberRow = Nothing
         Try
-            userName = SecuritySessionServices.CheckLogin(Function(p_UserName)
-                                                              Dim row As OnlineServicesDS.MemberRow = AlertServer.FindMember(p_UserName)
-                                                              Return If(row Is Nothing, Nothing, row.Password)
-                                                          End Function)
+            SecuritySessionServices.CheckLogin(Function(p_UserName)
+                                                   member = AlertServer.FindMember(p_UserName)
+                                                   Return If(member Is Nothing, Nothing, member.Password)
+                                               End Function)
         Catch ex As GenuineExceptions.PasswordKnowledgeIsNotProved
             Console.WriteLine("Login refused: unknown member or wrong password.")
             Throw
         End Try
-        Dim member As OnlineServicesDS.MemberRow = AlertServer.FindMember(userName)
-        Console.WriteLine("Login of {0} accepted, permissions {1}.", userName, member.Permissions)
+        Console.WriteLine("Login of {0} accepted, permissions {1}.", member.UserName, member.Permissions)
         Return New Member With {.UserName = member.UserName, .Permissions = CType(member.Permissions, Permission)}
     End Function
 End Class
 
 Public Class AlertCrudServices
-    Inherits MarshalByRefObject
+    Inherits PublishedService
     Implements IAlertCRUDServices
-
-    Public Overrides Function InitializeLifetimeService() As Object
-        Return Nothing
-    End Function
 
     ''' <summary>
     ''' The alert created last, or Nothing when there is none.
@@ -164,12 +166,8 @@ Public Class AlertCrudServices
 End Class
 
 Public Class AlertTestServices
-    Inherits MarshalByRefObject
+    Inherits PublishedService
     Implements IAlertTestServices
-
-    Public Overrides Function InitializeLifetimeService() As Object
-        Return Nothing
-    End Function
 
     Public Sub SubscribeToAlertTests(ByVal p_Receiver As IReceiverOfAlertTestNotifications, ByVal p_NotificationOfEventFailure As INotificationOfEventFailure) Implements IAlertTestServices.SubscribeToAlertTests
         SyncLock AlertServer.TestSubscribers
