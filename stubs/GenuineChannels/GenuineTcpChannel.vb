@@ -1,7 +1,6 @@
 ' Stand-in for the Genuine Channels library: a gtcp:// channel that hands its work on to .NET
 ' remoting's own TcpChannel and reports when a server it talks to is reached or lost.
 Imports System.Collections
-Imports System.IO
 Imports System.Net.Sockets
 Imports System.Runtime.Remoting.Channels
 Imports System.Runtime.Remoting.Channels.Tcp
@@ -133,16 +132,20 @@ Namespace GenuineTcp
         ''' </summary>
         Public Sub TimerCallback() Implements ITimerConsumer.TimerCallback
             For Each host As HostInformation In KnownHosts.ToArray()
-                If Not host.IsConnected Then Continue For
-                Dim address As New Uri(host.Url)
-                Try
-                    Using client As New TcpClient(address.Host, address.Port)
-                    End Using
-                Catch ex As SocketException
-                    SetConnected(host, False)
-                End Try
+                If host.IsConnected AndAlso Not IsReachable(host) Then SetConnected(host, False)
             Next
         End Sub
+
+        Private Shared Function IsReachable(ByVal p_Host As HostInformation) As Boolean
+            Dim address As New Uri(p_Host.Url)
+            Try
+                Using client As New TcpClient(address.Host, address.Port)
+                End Using
+                Return True
+            Catch ex As SocketException
+                Return False
+            End Try
+        End Function
 
         Private Sub SetConnected(ByVal p_Host As HostInformation, ByVal p_Connected As Boolean)
             SyncLock p_Host
@@ -164,16 +167,10 @@ Namespace GenuineTcp
             If url IsNot Nothing AndAlso url.StartsWith(Scheme) Then p_Message.Properties("__Uri") = ToTcp(url)
         End Sub
 
-        Private Shared Function IsConnectionFailure(ByVal p_Exception As Exception) As Boolean
-            While p_Exception IsNot Nothing
-                If TypeOf p_Exception Is SocketException OrElse TypeOf p_Exception Is IOException Then Return True
-                p_Exception = p_Exception.InnerException
-            End While
-            Return False
-        End Function
-
         ''' <summary>
-        ''' Watches each call to a server: an answer means connected, a broken connection means lost.
+        ''' Watches each call to a server: an answer means connected. A failed call may be the
+        ''' server's own exception or a lost connection, which the runtimes report in different
+        ''' ways, so the host is then probed.
         ''' </summary>
         Private Class ConnectionWatchingSink
             Implements IMessageSink
@@ -199,12 +196,12 @@ Namespace GenuineTcp
                 RewriteUri(msg)
                 Try
                     reply = m_NextSink.SyncProcessMessage(msg)
-                Catch ex As Exception When IsConnectionFailure(ex)
-                    m_Channel.SetConnected(m_Host, False)
+                Catch ex As Exception
+                    m_Channel.SetConnected(m_Host, IsReachable(m_Host))
                     Throw
                 End Try
                 Dim methodReturn As IMethodReturnMessage = TryCast(reply, IMethodReturnMessage)
-                m_Channel.SetConnected(m_Host, methodReturn Is Nothing OrElse Not IsConnectionFailure(methodReturn.Exception))
+                m_Channel.SetConnected(m_Host, methodReturn Is Nothing OrElse methodReturn.Exception Is Nothing OrElse IsReachable(m_Host))
                 Return reply
             End Function
 
