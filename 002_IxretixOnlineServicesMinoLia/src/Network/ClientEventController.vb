@@ -67,6 +67,7 @@ Namespace Network
                 ' A repeated number replaces the stored change. Changes that arrive early wait
                 ' here until their turn.
                 m_ReceivedEvents(seqNo) = change
+                m_GreatestAvailableItem = Math.Max(m_GreatestAvailableItem, seqNo)
                 AnalyzeCurrentState()
             End SyncLock
         End Sub
