@@ -73,10 +73,15 @@ Partial Public Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' NetworkChange raises this event off the UI thread. Window changes therefore go through
-    ''' DispatchInvocationToGuiThread.
+    ''' NetworkChange raises this event off the UI thread, so the handler first moves itself
+    ''' there, where the login dialog and Close may run.
     ''' </summary>
     Private Sub NetworkChange_NetworkAvailabilityChanged(ByVal sender As Object, ByVal e As System.Net.NetworkInformation.NetworkAvailabilityEventArgs)
+        If Not Dispatcher.CheckAccess() Then
+            Dispatcher.Invoke(New NetworkAvailabilityChangedEventHandler(AddressOf NetworkChange_NetworkAvailabilityChanged), sender, e)
+            Return
+        End If
+
         m_IsNetworkAvailable = NetworkInterface.GetIsNetworkAvailable()
 
         If GeneralNetworkIsAvailable() Then
@@ -87,13 +92,13 @@ Partial Public Class MainWindow
                 Return
             End Try
 
+            ' Attached before the login, which raises InvalidateData for the first load.
+            ConfigureReconnectedClient()
+
             If Not EstablishConnection() Then
                 Me.Close()
                 Return
             End If
-
-            Dim methodInvocation As New Network.MethodInvocation(New ConfigureReconnectedClientDelegate(AddressOf ConfigureReconnectedClient))
-            Network.NetworkEvents.DispatchInvocationToGuiThread(methodInvocation)
 
         Else
             ' When the network is down, the saved credentials are cleared.
@@ -112,7 +117,6 @@ Partial Public Class MainWindow
         End If
     End Sub
 
-    Private Delegate Sub ConfigureReconnectedClientDelegate()
     ''' <summary>
     ''' This re-attaches the tray and network handlers that ConfigureDisconnectedClient or
     ''' MainWindow_Loaded detached.
@@ -191,12 +195,10 @@ Partial Public Class MainWindow
             End If
 
         Else
-            ' With no network at startup, the window is forced hidden and the tray handlers
-            ' are detached, so tray clicks do nothing until ConfigureReconnectedClient runs.
+            ' With no network at startup, the window is forced hidden and the tray and network
+            ' handlers are detached, so tray clicks do nothing until ConfigureReconnectedClient runs.
             m_CloseButtonClicked = True
-            ExtendedNotifyIcon_OnHideWindow()
-            RemoveHandler m_ExtendedNotifyIcon.MouseLeave, New ExtendedNotifyIcon.MouseLeaveHandler(AddressOf ExtendedNotifyIcon_OnHideWindow)
-            RemoveHandler m_ExtendedNotifyIcon.MouseClick, New ExtendedNotifyIcon.MouseClickHandler(AddressOf ExtendedNotifyIcon_OnShowWindow)
+            ConfigureDisconnectedClient()
 
         End If
     End Sub
@@ -285,18 +287,21 @@ Partial Public Class MainWindow
     End Sub
 
     Private Sub SetNotifyIcon()
-        Dim myStream As Stream = Application.GetResourceStream(New Uri("pack://application:,,/Images/IxretixIon2.ico")).Stream
-        m_ExtendedNotifyIcon.targetNotifyIcon.Icon = New System.Drawing.Icon(myStream)
+        Using myStream As Stream = Application.GetResourceStream(New Uri("pack://application:,,/Images/IxretixIon2.ico")).Stream
+            m_ExtendedNotifyIcon.targetNotifyIcon.Icon = New System.Drawing.Icon(myStream)
+        End Using
     End Sub
 
     Private Sub GridFadeInStoryBoard_Completed(ByVal sender As Object, ByVal e As EventArgs)
-        ' The final opacity is also stored as a local value, so the window keeps it once a
-        ' storyboard is stopped and its animated value is released.
+        ' The final opacity is also stored as a local value, so the window and grid keep it
+        ' once a storyboard is stopped and its animated value is released.
         Me.Opacity = 1
+        uiGridMain.Opacity = 1
     End Sub
 
     Private Sub GridFadeOutStoryBoard_Completed(ByVal sender As Object, ByVal e As EventArgs)
         Me.Opacity = 0
+        uiGridMain.Opacity = 0
     End Sub
 
     ''' <summary>

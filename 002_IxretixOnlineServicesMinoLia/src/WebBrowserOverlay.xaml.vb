@@ -42,6 +42,7 @@ Partial Public Class WebBrowserOverlay
                                                           If owningWindow.IsVisible = True Then
                                                               Me.Owner = owningWindow
                                                               Me.Show()
+                                                              Me.OnSizeLocationChanged()
                                                           End If
                                                       End Sub
         End If
@@ -59,6 +60,9 @@ Partial Public Class WebBrowserOverlay
     End Sub
 
     Private Sub OnSizeLocationChanged()
+        ' Before the owner is shown the overlay has no Owner and no window to move. It is placed
+        ' once it is shown.
+        If Me.Owner Is Nothing Then Return
 
         ' These are logical units of 1/96 inch. TransformToDevice scales them to pixels: at 150%
         ' scaling, an offset of 100 becomes 150.

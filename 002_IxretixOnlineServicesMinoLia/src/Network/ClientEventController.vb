@@ -59,8 +59,8 @@ Namespace Network
         Public Sub AddChange(ByVal seqNo As Integer, ByVal change As Object)
             SyncLock m_LockForLocalMembers
                 ' Numbers below the expected one were already delivered or discarded by
-                ' StopWaiting, so they are ignored.
-                If seqNo < m_RequestedItem Then
+                ' StopWaiting, and the expected one may be in delivery, so they are ignored.
+                If seqNo < m_RequestedItem OrElse (seqNo = m_RequestedItem AndAlso m_ChangeInDelivery) Then
                     Return
                 End If
 
@@ -85,6 +85,7 @@ Namespace Network
                 m_RequestedItem = -1
                 m_GreatestAvailableItem = -1
                 m_CurrentTimeout = -1
+                m_CurrentTimeoutSpecified = False
             End SyncLock
         End Sub
 
@@ -132,6 +133,7 @@ Namespace Network
                     ' Clearing the flag means that after each delivery the gap deadline starts
                     ' again.
                     m_CurrentTimeoutSpecified = False
+                    m_ChangeInDelivery = True
 
                     Dim change As Object = m_ReceivedEvents(m_RequestedItem)
                     Dim mi As New MethodInvocation(New AcceptChangeEventHandler(AddressOf OnAcceptChange), _
@@ -157,6 +159,7 @@ Namespace Network
         Private m_GreatestAvailableItem As Integer = -1
         Private m_CurrentTimeout As Integer = -1
         Private m_CurrentTimeoutSpecified As Boolean
+        Private m_ChangeInDelivery As Boolean
 
         ''' <summary>
         ''' The controller starts waiting, so nothing is delivered until StopWaiting is called.
@@ -191,6 +194,7 @@ Namespace Network
             RaiseEvent AcceptChange(p_SequenceNumber, p_Change, p_Tag)
             SyncLock m_LockForLocalMembers
                 m_RequestedItem += 1
+                m_ChangeInDelivery = False
             End SyncLock
             AnalyzeCurrentState()
         End Sub

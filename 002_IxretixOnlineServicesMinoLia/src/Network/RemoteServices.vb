@@ -327,11 +327,12 @@ Namespace Network
 
                 ' Repeats until the login and subscriptions succeed or a check returns False. A
                 ' failed attempt clears MemberCredentials. The next pass refills it from p_Member
-                ' when one was given, and otherwise returns False.
+                ' when one was given and not yet tried, and otherwise returns False.
                 Do While (True)
 
                     If (p_Member IsNot Nothing AndAlso MemberCredentials Is Nothing) Then
                         MemberCredentials = p_Member
+                        p_Member = Nothing
                     End If
 
                     If (MemberCredentials Is Nothing) Then
