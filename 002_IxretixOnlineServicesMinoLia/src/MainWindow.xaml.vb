@@ -423,8 +423,7 @@ Partial Public Class MainWindow
     Private Delegate Sub DataContext_LoadAlert_EventHandler(ByVal p_Alert As Alert)
     Private Sub DataContext_LoadAlert(ByVal p_Alert As OSCommon.DataTransferObjects.Alert)
 
-        Dim htmlContent As String = p_Alert.HTMLContent
-        m_AlertWebBrowser.DocumentText = htmlContent
+        m_AlertWebBrowser.DocumentText = p_Alert.HTMLContent
 
         ' A loaded alert pops up only when its title differs from the persisted LastMessage.
         ' This means an alert already shown, even in an earlier session, loads silently.
@@ -452,8 +451,7 @@ Partial Public Class MainWindow
     Private Sub NetworkEvents_NotificationOfAlertChange(ByVal p_TypeOfChange As OSCommon.Entities.TypeOfChange, ByVal p_Alert As Alert)
         Select Case p_TypeOfChange
             Case TypeOfChange.Add
-                Dim htmlContent = p_Alert.HTMLContent
-                m_AlertWebBrowser.DocumentText = htmlContent
+                m_AlertWebBrowser.DocumentText = p_Alert.HTMLContent
                 My.Settings.LastMessage = p_Alert.Title
                 My.Settings.Save()
                 Me.ExtendedNotifyIcon_OnShowWindow()
@@ -464,8 +462,7 @@ Partial Public Class MainWindow
             Case TypeOfChange.Update
 
             Case TypeOfChange.Replace
-                Dim htmlContent As String = p_Alert.HTMLContent
-                m_AlertWebBrowser.DocumentText = htmlContent
+                m_AlertWebBrowser.DocumentText = p_Alert.HTMLContent
                 My.Settings.LastMessage = p_Alert.Title
                 My.Settings.Save()
                 Me.ExtendedNotifyIcon_OnShowWindow()
@@ -474,12 +471,10 @@ Partial Public Class MainWindow
                 PinButton.RaiseEvent(fauxClick)
 
             Case TypeOfChange.CancelOther
-                Dim htmlContent As String = p_Alert.HTMLContent
-                m_AlertWebBrowser.DocumentText = htmlContent
+                m_AlertWebBrowser.DocumentText = p_Alert.HTMLContent
 
             Case TypeOfChange.CancelAll
-                Dim htmlContent As String = p_Alert.HTMLContent
-                m_AlertWebBrowser.DocumentText = htmlContent
+                m_AlertWebBrowser.DocumentText = p_Alert.HTMLContent
                 Me.ExtendedNotifyIcon_OnShowWindow()
                 Dim fauxClick As New RoutedEventArgs(ButtonBase.ClickEvent)
                 Me.PinButton.IsChecked = True
@@ -496,8 +491,7 @@ Partial Public Class MainWindow
     Private Sub NetworkEvents_NotificationOfAlertTest(ByVal p_TypeOfChange As OSCommon.Entities.TypeOfChange, ByVal p_Alert As Alert)
         Select Case p_TypeOfChange
             Case TypeOfChange.Add
-                Dim htmlContent = p_Alert.HTMLContent
-                m_AlertWebBrowser.DocumentText = htmlContent
+                m_AlertWebBrowser.DocumentText = p_Alert.HTMLContent
                 Me.ExtendedNotifyIcon_OnShowWindow()
                 Dim fauxClick As New RoutedEventArgs(ButtonBase.ClickEvent)
                 Me.PinButton.IsChecked = True
@@ -506,20 +500,17 @@ Partial Public Class MainWindow
             Case TypeOfChange.Update
 
             Case TypeOfChange.Replace
-                Dim htmlContent As String = p_Alert.HTMLContent
-                m_AlertWebBrowser.DocumentText = htmlContent
+                m_AlertWebBrowser.DocumentText = p_Alert.HTMLContent
                 Me.ExtendedNotifyIcon_OnShowWindow()
                 Dim fauxClick As New RoutedEventArgs(ButtonBase.ClickEvent)
                 Me.PinButton.IsChecked = True
                 PinButton.RaiseEvent(fauxClick)
 
             Case TypeOfChange.CancelOther
-                Dim htmlContent As String = p_Alert.HTMLContent
-                m_AlertWebBrowser.DocumentText = htmlContent
+                m_AlertWebBrowser.DocumentText = p_Alert.HTMLContent
 
             Case TypeOfChange.CancelAll
-                Dim htmlContent As String = p_Alert.HTMLContent
-                m_AlertWebBrowser.DocumentText = htmlContent
+                m_AlertWebBrowser.DocumentText = p_Alert.HTMLContent
                 Me.ExtendedNotifyIcon_OnShowWindow()
                 Dim fauxClick As New RoutedEventArgs(ButtonBase.ClickEvent)
                 Me.PinButton.IsChecked = True

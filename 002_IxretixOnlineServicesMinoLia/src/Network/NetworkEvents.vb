@@ -28,8 +28,6 @@ Namespace Network
         End Sub
 
         Public Shared Sub DispatchInvocationToGuiThread(ByVal p_MethodInvocationAsObject As Object)
-            Dim theMethodInvocation As MethodInvocation
-
             ' Dispatcher.Invoke is synchronous, so the calling thread blocks until the UI thread
             ' has run the invocation. The re-entered call passes this check and falls through to
             ' Invoke.
@@ -39,8 +37,7 @@ Namespace Network
                 Exit Sub
             End If
 
-            theMethodInvocation = CType(p_MethodInvocationAsObject, MethodInvocation)
-            theMethodInvocation.Invoke()
+            CType(p_MethodInvocationAsObject, MethodInvocation).Invoke()
         End Sub
 
         ''' <summary>

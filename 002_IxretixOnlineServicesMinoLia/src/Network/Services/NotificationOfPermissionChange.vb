@@ -17,8 +17,6 @@ Namespace Network.Services
         End Function
 
         Public Sub PermissionChanged(p_AffectedMember As Member) Implements INotificationOfPermissionChange.PermissionChanged
-
-            Dim lMethodInvocation As New MethodInvocation(New NetworkEvents.PermissionChangedEventHandler(AddressOf NetworkEvents.OnPermissionChanged), New Object() {p_AffectedMember})
             ' Called directly rather than queued, so the server's call waits until the UI thread
             ' has raised PermissionChanged.
             NetworkEvents.OnPermissionChanged(p_AffectedMember)
