@@ -110,8 +110,8 @@ Friend NotInheritable Class Win32
 
         Public Sub New(ByVal pt As POINT)
 
-            Me.X = Convert.ToInt32(pt.X)
-            Me.Y = Convert.ToInt32(pt.Y)
+            Me.X = pt.X
+            Me.Y = pt.Y
 
         End Sub
     End Structure

@@ -7,7 +7,6 @@ Imports System.Threading
 Imports System.Windows
 Imports System.Windows.Threading
 Imports Belikov.GenuineChannels
-Imports Belikov.GenuineChannels.DotNetRemotingLayer
 Imports Belikov.GenuineChannels.Security
 Imports Belikov.GenuineChannels.Security.ZeroProofAuthorization
 Imports Belikov.GenuineChannels.TransportContext
@@ -172,15 +171,7 @@ Namespace Network
         ''' </summary>
         Public Property IAlertCrudServices As IAlertCRUDServices
 
-        Private _iAlertTestServices As IAlertTestServices
         Public Property IAlertTestServices As IAlertTestServices
-            Set(value As IAlertTestServices)
-                _iAlertTestServices = value
-            End Set
-            Get
-                Return _iAlertTestServices
-            End Get
-        End Property
 
 
         ''' <summary>
@@ -237,35 +228,27 @@ Namespace Network
                 Case GenuineEventType.ConnectionEstablished
                     ConnectionEstablished = True
                     ConnectionIsReestablished = False
-                    Exit Select
                 Case GenuineEventType.ControlChannelIsReestablished
                     ConnectionIsReestablished = True
-                    Exit Select
                 ' Every failure kind below resets both flags to False.
                 Case GenuineEventType.ConnectionIsOutOfReach
                     ConnectionEstablished = False
                     ConnectionIsReestablished = False
-                    Exit Select
                 Case GenuineEventType.CommonConnectionFailure
                     ConnectionEstablished = False
                     ConnectionIsReestablished = False
-                    Exit Select
                 Case GenuineEventType.EncryptionFailure
                     ConnectionEstablished = False
                     ConnectionIsReestablished = False
-                    Exit Select
                 Case GenuineEventType.ZpaAuthorizationFailure
                     ConnectionEstablished = False
                     ConnectionIsReestablished = False
-                    Exit Select
                 Case GenuineEventType.AuthorizationFailure
                     ConnectionEstablished = False
                     ConnectionIsReestablished = False
-                    Exit Select
                 Case GenuineEventType.AutoDiscoveryIsFailed
                     ConnectionEstablished = False
                     ConnectionIsReestablished = False
-                    Exit Select
             End Select
         End Sub
 
@@ -344,17 +327,17 @@ Namespace Network
                     ' This value is always going to be provided out of the realm 
                     ' of the web based user interface 
 
-                    m_ITransportContext = DirectCast(m_GenuineTcpChannel, BasicChannelWithSecurity).ITransportContext
+                    m_ITransportContext = m_GenuineTcpChannel.ITransportContext
 
                     ' Activator.GetObject only builds proxies, and nothing is sent to the server
                     ' until the first call on them.
-                    ISecurityServices = DirectCast(Activator.GetObject(GetType(ISecurityServices), String.Format("{0}/", TCPServerURL) + "SecurityServices.rem"), ISecurityServices)
-                    IAlertCrudServices = DirectCast(Activator.GetObject(GetType(IAlertCRUDServices), String.Format("{0}/", TCPServerURL) + "AlertCrudServices.rem"), IAlertCRUDServices)
-                    IAlertTestServices = DirectCast(Activator.GetObject(GetType(IAlertTestServices), String.Format("{0}/", TCPServerURL) + "AlertTestServices.rem"), IAlertTestServices)
+                    ISecurityServices = DirectCast(Activator.GetObject(GetType(ISecurityServices), String.Format("{0}/SecurityServices.rem", TCPServerURL)), ISecurityServices)
+                    IAlertCrudServices = DirectCast(Activator.GetObject(GetType(IAlertCRUDServices), String.Format("{0}/AlertCrudServices.rem", TCPServerURL)), IAlertCRUDServices)
+                    IAlertTestServices = DirectCast(Activator.GetObject(GetType(IAlertTestServices), String.Format("{0}/AlertTestServices.rem", TCPServerURL)), IAlertTestServices)
 
                     Dim lNotUsedHere As String = Nothing
                     ' Designate the requirement to know what the parsed URI will be
-                    m_ParsedServerUri = GenuineUtility.Parse(String.Format("{0}/", TCPServerURL) + "SecurityServices.rem", lNotUsedHere)
+                    m_ParsedServerUri = GenuineUtility.Parse(String.Format("{0}/SecurityServices.rem", TCPServerURL), lNotUsedHere)
                     ' *************
 
                     Try
