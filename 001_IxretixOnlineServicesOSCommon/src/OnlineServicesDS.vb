@@ -593,9 +593,9 @@ Public Class OnlineServicesDS
             Me.columnPassword.AllowDBNull = false
             Me.columnPassword.MaxLength = 50
             Me.columnDescription.AllowDBNull = false
-            ' 2147483647 is Integer.MaxValue, so Description has no practical length limit, unlike
-            ' the 50-character UserName and Password.
-            Me.columnDescription.MaxLength = 2147483647
+            ' Description has no practical length limit, unlike the 50-character UserName and
+            ' Password.
+            Me.columnDescription.MaxLength = Integer.MaxValue
             Me.columnPermissions.AllowDBNull = false
             Me.columnCreated.AllowDBNull = false
             Me.columnModified.AllowDBNull = false
@@ -951,8 +951,7 @@ Public Class OnlineServicesDS
             Me.columnUID.Unique = true
             Me.columnCreated.AllowDBNull = false
             Me.columnHTMLContent.AllowDBNull = false
-            ' 2147483647 is Integer.MaxValue, so HTMLContent has no practical length limit.
-            Me.columnHTMLContent.MaxLength = 2147483647
+            Me.columnHTMLContent.MaxLength = Integer.MaxValue
             Me.columnModified.AllowDBNull = false
             Me.columnTitle.AllowDBNull = false
             Me.columnTitle.MaxLength = 50
